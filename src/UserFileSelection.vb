@@ -1,0 +1,53 @@
+Imports System.IO
+
+Module UserFileSelection
+    Public Sub SetUpDirList(ByVal DirsPath As String, ByVal FileType As String)
+        ' Both listings are read before the form is touched, so an unreadable path only shows the
+        ' message and leaves the current list as it was.
+        On Error GoTo NoDir
+        Dim objDir As New DirectoryInfo(DirsPath)
+        Dim aryDirs() As DirectoryInfo = objDir.GetDirectories
+        Dim arySongs() As FileInfo = objDir.GetFiles(FileType)
+        Dim subDir As DirectoryInfo
+        Dim Song As FileInfo
+        With frmFahrplan
+            .txtCurrentPath.Text = DirsPath
+            .cmbFileType.Text = FileType
+            .lstFileList.Items.Clear()
+            ' These two entries always come first, even in an empty folder.
+            .lstFileList.Items.Add("[\]")
+            .lstFileList.Items.Add("[..]")
+            For Each subDir In aryDirs
+                ' Keeps the text after the last backslash, e.g. "\Storage\Timetables" gives
+                ' "Timetables".
+                .lstFileList.Items.Add("[" & Mid$(subDir.FullName, InStrRev(subDir.FullName, "\") + 1) & "]")
+            Next
+            objDir.GetFiles(FileType)
+            For Each Song In arySongs
+                .lstFileList.Items.Add(Mid$(Song.FullName, InStrRev(Song.FullName, "\") + 1))
+            Next
+        End With
+        Exit Sub
+NoDir:
+        MsgBox("Error" & vbCrLf & DirsPath, MsgBoxStyle.Exclamation, "Error")
+
+    End Sub
+
+    Public Sub SetUpTemplateList()
+        Dim objDir As New DirectoryInfo(AppPath & "\Templates\HTML\")
+        Dim aryDirs() As DirectoryInfo = objDir.GetDirectories
+        Dim index As Byte
+
+        Dim Customer As DirectoryInfo 'temp vars to hold the files found
+        Dim Order As FileInfo
+        ' Clears earlier names so that a shorter rescan leaves no old entries.
+        Array.Clear(TemplateNames, 0, 255)
+        For Each Customer In aryDirs
+            For Each Order In Customer.GetFiles("template.htm")
+                ' A subfolder counts as a template only if it holds template.htm.
+                TemplateNames(index) = Mid$(Customer.FullName, InStrRev(Customer.FullName, "\") + 1)
+                index = index + 1
+            Next
+        Next
+    End Sub
+End Module
