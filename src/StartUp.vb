@@ -5,10 +5,8 @@ Module StartUp
 
     Public Sub SetStartUp()
         'Set App Path
-        AppPath = System.IO.Path.GetDirectoryName(System.Reflection.[Assembly].GetExecutingAssembly().GetName().CodeBase)
-        ' CodeBase is a URI, so GetDirectoryName leaves a "file:\" prefix; it is cut off to get a
-        ' plain directory path.
-        If AppPath.StartsWith("file:\") = True Then AppPath = AppPath.Substring(6)
+        ' CodeBase is a URI; its LocalPath is the plain file path on Windows and on Mono.
+        AppPath = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.[Assembly].GetExecutingAssembly().GetName().CodeBase).LocalPath)
 
         'Load Configs
         LoadConfigs()

@@ -18,13 +18,12 @@ Module UserFileSelection
             .lstFileList.Items.Add("[\]")
             .lstFileList.Items.Add("[..]")
             For Each subDir In aryDirs
-                ' Keeps the text after the last backslash, e.g. "\Storage\Timetables" gives
-                ' "Timetables".
-                .lstFileList.Items.Add("[" & Mid$(subDir.FullName, InStrRev(subDir.FullName, "\") + 1) & "]")
+                ' Only the folder's own name, e.g. "\Storage\Timetables" gives "Timetables".
+                .lstFileList.Items.Add("[" & subDir.Name & "]")
             Next
             objDir.GetFiles(FileType)
             For Each Song In arySongs
-                .lstFileList.Items.Add(Mid$(Song.FullName, InStrRev(Song.FullName, "\") + 1))
+                .lstFileList.Items.Add(Song.Name)
             Next
         End With
         Exit Sub
@@ -45,7 +44,7 @@ NoDir:
         For Each Customer In aryDirs
             For Each Order In Customer.GetFiles("template.htm")
                 ' A subfolder counts as a template only if it holds template.htm.
-                TemplateNames(index) = Mid$(Customer.FullName, InStrRev(Customer.FullName, "\") + 1)
+                TemplateNames(index) = Customer.Name
                 index = index + 1
             Next
         Next
