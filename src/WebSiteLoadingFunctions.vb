@@ -239,7 +239,7 @@ Module WebSiteLoadingFunctions
                         PosEnd(3) = InStr(Pos(3), RawHTMLlocal, StructureVars.Analysis.DeutscheBahn.AnalyseHTML.AnalyseTrip.StartGleis.Ender)
                         Dim BufferGleis As String = Mid(RawHTMLlocal, Pos(3), PosEnd(3) - Pos(3))
 
-                        If BufferGleis <> vbLf + "&nbsp;" + vbLf Then
+                        If BufferGleis <> "&nbsp;" Then
                             StructureVars.FahrPlan(GruppeCount1, GruppeCount2).FahrplanMain.StartPunkt += " - Gleis " + BufferGleis
                         End If
                         'Fahrzeug typ
@@ -273,7 +273,7 @@ Module WebSiteLoadingFunctions
                         PosEnd(3) = InStr(Pos(3), RawHTMLlocal, StructureVars.Analysis.DeutscheBahn.AnalyseHTML.AnalyseTrip.EndGleis.Ender)
                         BufferGleis = Mid(RawHTMLlocal, Pos(3), PosEnd(3) - Pos(3))
 
-                        If BufferGleis <> vbLf + "&nbsp;" + vbLf Then
+                        If BufferGleis <> "&nbsp;" Then
                             StructureVars.FahrPlan(GruppeCount1, GruppeCount2).FahrplanMain.EndPunkt += " - Gleis " + BufferGleis
                         End If
                         StructureVars.FahrPlan(GruppeCount1, 0).FahrplanMain.AnzahlTrips = GruppeCount2
