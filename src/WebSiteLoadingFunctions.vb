@@ -428,9 +428,11 @@ Module WebSiteLoadingFunctions
         End If
 
         ' The page is parsed only after a successful request. The template, the last timetable and
-        ' the raw timetable file are then built from what GetHTMLData stored.
+        ' the raw timetable file are then built from what GetHTMLData stored, unless it found an
+        ' error page and switched to the debug view.
         If UseSocket() Then
             GetHTMLData()
+            If StructureVars.CurrentMenu = StructureVars.MenuTree.Debug Then Exit Sub
             CompileTemplate("")
             SaveLastFahrPlan()
             SaveRawFahrplan(StructureVars.AppPath + "\Temp\lastfahrplan.fps")

@@ -36,6 +36,7 @@ Friend Module TestData
         SetOtherVars()
         LoadConfigs()
         SetUpTemplateList()
+        SetFahrPlanWindow()
         ChangeMenu(StructureVars.MenuTree.MainMenu)
         Return folder
     End Function
