@@ -138,11 +138,7 @@ Public Class QueryTests
 
     <Fact>
     Public Sub NothingListeningIsASocketError()
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim closedPort As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
-        UseProxy(closedPort)
+        UseProxy(ClosedPort())
 
         Query("Deutsche Bahn", "Wuppertal", "Hbf", "Essen", "Hbf", "08:00")
         Assert.Equal(StructureVars.MenuTree.Debug, StructureVars.CurrentMenu)
@@ -152,20 +148,10 @@ Public Class QueryTests
 
     <Fact>
     Public Sub CheckInTheDebugViewQueriesAgain()
-        With StructureVars.ErstellterFahrplan
-            .StartOrt = "Wuppertal"
-            .StartHalteStelle = "Vohwinkel"
-            .EndOrt = "Essen"
-            .EndHalteStelle = "Hbf"
-            .UhrZeit.Stunden = "08"
-            .UhrZeit.Minuten = "00"
-            .Datum.Tag = "15"
-            .Datum.Monat = "12"
-            .Datum.Jahr = "2026"
-            .AbfahrtOrAnkunft = "dep"
-        End With
-        StructureVars.FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten = 0
-        ClickOn(Form.picMenu4)
+        UseProxy(ClosedPort())
+        Query("Deutsche Bahn", "Wuppertal", "Vohwinkel", "Essen", "Hbf", "08:00")
+        Assert.Equal(StructureVars.MenuTree.Debug, StructureVars.CurrentMenu)
+        UseProxy(server.Port)
         CheckButtonClick()
 
         Assert.Equal(3, CInt(StructureVars.FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten))

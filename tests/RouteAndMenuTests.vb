@@ -30,10 +30,7 @@ Public Class RouteAndMenuTests
         Assert.Equal("12", StructureVars.TempDate.Monat)
 
         ' The query takes the date; with nothing listening it ends in the debug view.
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        StructureVars.Config.ProxyPort = CStr(CType(probe.LocalEndpoint, Net.IPEndPoint).Port)
-        probe.Stop()
+        StructureVars.Config.ProxyPort = CStr(ClosedPort())
         StructureVars.Config.NeedProxy = "Ja"
         StructureVars.Config.ProxyURL = "127.0.0.1"
         CheckButtonClick()

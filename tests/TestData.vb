@@ -22,12 +22,14 @@ Friend Module TestData
     ''' Save and Temp, and reloads the settings from it.
     ''' </summary>
     Public Function Fresh() As String
+        Dim root As String = Path.Combine(Path.GetTempPath(), "fahrplan-tests")
         If Not started Then
             SetStartUp()
             CreateHandles(Form)
+            If Directory.Exists(root) Then Directory.Delete(root, True)
             started = True
         End If
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "fahrplan-" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(root, Guid.NewGuid().ToString("N"))
         FileIO.FileSystem.CopyDirectory(Path.Combine(ExeFolder, "Config"), Path.Combine(folder, "Config"))
         FileIO.FileSystem.CopyDirectory(Path.Combine(ExeFolder, "Templates"), Path.Combine(folder, "Templates"))
         Directory.CreateDirectory(Path.Combine(folder, "Save"))
@@ -53,6 +55,14 @@ Friend Module TestData
     Public Sub ClickOn(ByVal target As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {EventArgs.Empty})
     End Sub
+
+    ''' <summary>A loopback port that nothing listens on.</summary>
+    Public Function ClosedPort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        ClosedPort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
 
     Public Function Lines(ByVal file As String) As String()
         Return Split(LoadFile(file), vbNewLine)
