@@ -4,7 +4,6 @@
 ' takes a POST sent to it directly. It searches the small timetable in timetable.txt beside it and
 ' writes its answer in the markup that the program's parser reads.
 ' Start: mono TimetableServer.exe PORT
-Imports System.Collections.Generic
 Imports System.Globalization
 Imports System.IO
 Imports System.Net
