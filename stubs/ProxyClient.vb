@@ -63,7 +63,7 @@ Namespace Starksoft.Net.Proxy.PPC
                 Dim b As Integer = stream.ReadByte()
                 If b = -1 Then
                     client.Close()
-                    Throw New ProxyException("The proxy closed the connection before it answered.")
+                    Throw New IO.IOException("The proxy closed the connection before it answered.")
                 End If
                 reply.Append(ChrW(b))
             Loop
@@ -72,17 +72,9 @@ Namespace Starksoft.Net.Proxy.PPC
             Dim statusParts() As String = reply.ToString().Split(New Char() {" "c}, 3)
             If statusParts.Length < 2 OrElse statusParts(1) <> "200" Then
                 client.Close()
-                Throw New ProxyException("The proxy refused the tunnel to " & target & ": " & reply.ToString().Split(ChrW(13), ChrW(10))(0))
+                Throw New IO.IOException("The proxy refused the tunnel to " & target & ": " & reply.ToString().Split(ChrW(13), ChrW(10))(0))
             End If
             Return client
         End Function
-    End Class
-
-    Public Class ProxyException
-        Inherits Exception
-
-        Public Sub New(ByVal message As String)
-            MyBase.New(message)
-        End Sub
     End Class
 End Namespace

@@ -144,7 +144,7 @@ Public Class StandInServer
     End Function
 
     ''' <summary>Form fields; values may hold raw spaces and umlauts, "+" and %XX.</summary>
-    Public Shared Function ParseForm(ByVal body As String) As Dictionary(Of String, String)
+    Private Shared Function ParseForm(ByVal body As String) As Dictionary(Of String, String)
         Dim fields As New Dictionary(Of String, String)
         For Each pair As String In body.Split("&"c)
             Dim eq As Integer = pair.IndexOf("="c)
@@ -159,7 +159,7 @@ Public Class StandInServer
         Return ""
     End Function
 
-    Public Function Answer(ByVal requestPath As String, ByVal fields As Dictionary(Of String, String)) As String
+    Private Function Answer(ByVal requestPath As String, ByVal fields As Dictionary(Of String, String)) As String
         Dim isBahn As Boolean = requestPath.StartsWith("/bin/query.exe")
         If Not isBahn And Not requestPath.StartsWith("/de/fahrplanauskunft") Then
             Return "<html><body><h1>Seite nicht gefunden</h1></body></html>"
