@@ -404,12 +404,14 @@ Public Class Timetable
     ''' <summary>Adds every trip of the line in both directions.</summary>
     Private Sub AddRuns(ByVal line As Line, ByVal first As Integer, ByVal last As Integer, ByVal every As Integer, ByVal stops As List(Of String()))
         Dim total As Integer = CInt(stops(stops.Count - 1)(2))
+        Dim stations As List(Of Station) = stops.ConvertAll(Function(s) StationFor(s(0), s(1)))
         For start As Integer = first To last Step every
             Dim forward As New Run With {.Line = line}
             Dim backward As New Run With {.Line = line}
-            For Each s As String() In stops
-                forward.Calls.Add(New StopTime With {.Station = StationFor(s(0), s(1)), .Minute = start + CInt(s(2)), .Platform = s(3)})
-                backward.Calls.Insert(0, New StopTime With {.Station = StationFor(s(0), s(1)), .Minute = start + total - CInt(s(2)), .Platform = s(3)})
+            For k As Integer = 0 To stops.Count - 1
+                Dim s As String() = stops(k)
+                forward.Calls.Add(New StopTime With {.Station = stations(k), .Minute = start + CInt(s(2)), .Platform = s(3)})
+                backward.Calls.Insert(0, New StopTime With {.Station = stations(k), .Minute = start + total - CInt(s(2)), .Platform = s(3)})
             Next
             m_Runs.Add(forward)
             m_Runs.Add(backward)
