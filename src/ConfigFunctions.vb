@@ -251,13 +251,13 @@ Module ConfigFunctions
         ConfigString = ConfigString & "[<Overview>]"
 
         For ScanOver = 1 To FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten Step 1
+            ConfigString = ConfigString & "(" & FahrPlan(ScanOver, 0).FahrplanMain.AnzahlTrips & ")"
             For ScanOver2 = 1 To FahrPlan(ScanOver, 0).FahrplanMain.AnzahlTrips Step 1
-                ConfigString = ConfigString & "(" & FahrPlan(ScanOver, 0).FahrplanMain.AnzahlTrips & ")"
                 ConfigString = ConfigString & "[<Special>]" & FahrPlan(ScanOver, ScanOver2).FahrplanMain.StartZeit
                 ConfigString = ConfigString & "[<Special>]" & FahrPlan(ScanOver, ScanOver2).FahrplanMain.StartPunkt
                 ConfigString = ConfigString & "[<Special>]" & FahrPlan(ScanOver, ScanOver2).FahrplanMain.FahrZeugTyp
                 ConfigString = ConfigString & "[<Special>]" & FahrPlan(ScanOver, ScanOver2).FahrplanMain.EndZeit
-                ConfigString = ConfigString & "[<Special>]" & FahrPlan(ScanOver, ScanOver2).FahrplanMain.StartPunkt
+                ConfigString = ConfigString & "[<Special>]" & FahrPlan(ScanOver, ScanOver2).FahrplanMain.EndPunkt
             Next ScanOver2
             ConfigString = ConfigString & "[<Special>]"
         Next ScanOver
@@ -361,7 +361,7 @@ Module ConfigFunctions
                 FahrPlan(ScanOver, ScanOver2).FahrplanMain.EndZeit = Left(ConfigString, InStr(ConfigString, DeleteString) - 1)
                 ConfigString = Mid(ConfigString, InStr(ConfigString, DeleteString) + DeleteStringLenght)
 
-                FahrPlan(ScanOver, ScanOver2).FahrplanMain.StartPunkt = Left(ConfigString, InStr(ConfigString, DeleteString) - 1)
+                FahrPlan(ScanOver, ScanOver2).FahrplanMain.EndPunkt = Left(ConfigString, InStr(ConfigString, DeleteString) - 1)
 
             Next ScanOver2
         Next ScanOver

@@ -183,8 +183,9 @@ Module MenuFunction
             ChangeMenu(StructureVars.MenuTree.FahrPlanAnzeigen)
             frmFahrplan.txtFileName.ReadOnly = False
         ElseIf StructureVars.CurrentMenu = StructureVars.MenuTree.Einstellungen Then
-            ' Applies the selected node's value before saving, so the last edit is stored too.
-            ChangeConfigMenu(frmFahrplan.tvwConfig.SelectedNode.Text, True)
+            ' Applies the selected node's value before saving, so the last edit is stored too. With
+            ' no node selected there is no edit to apply.
+            If Not frmFahrplan.tvwConfig.SelectedNode Is Nothing Then ChangeConfigMenu(frmFahrplan.tvwConfig.SelectedNode.Text, True)
             SaveConfigs()
             MsgBox("Einstellungen gespeichert!", MsgBoxStyle.Information, Nothing)
         End If

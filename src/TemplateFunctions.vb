@@ -131,11 +131,11 @@ Module TemplateFunctions
 			CompileFahrPlan = CompileFahrPlan & TemplateContend(6)
 		Next x
 
-		' Runs before the footer is appended, so a [<TemplatePath>] in the footer stays as
-		' written.
-		CompileFahrPlan = Replace(CompileFahrPlan, "[<TemplatePath>]", Config.TemplatePath & "\")
-
 		CompileFahrPlan = CompileFahrPlan & TemplateContend(7)
+
+		' Runs after the footer is appended, so a [<TemplatePath>] in the footer points into the
+		' template folder too.
+		CompileFahrPlan = Replace(CompileFahrPlan, "[<TemplatePath>]", Config.TemplatePath & "\")
 
 		' Runs last, over the whole page. Only lowercase umlauts and ß become entities; capitals
 		' stay as they are.

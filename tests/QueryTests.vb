@@ -89,6 +89,8 @@ Public Class QueryTests
         Query("VRR.de", "Hagen", "Hbf", "Düsseldorf", "Hbf", "08:00")
 
         Assert.Contains("CONNECT www.vrr.de:80 | POST /de/fahrplanauskunft/index.html", serverLog.ToString())
+        ' "ü" is two bytes: the announced length still covers the whole form, up to its last field.
+        Assert.EndsWith("&lineRestriction=400", serverLog.ToString().TrimEnd())
         Assert.Equal(StructureVars.MenuTree.FahrPlanAnzeigen, StructureVars.CurrentMenu)
         Assert.Equal(3, CInt(StructureVars.FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten))
         With StructureVars.FahrPlan(1, 0).FahrPlanOverView

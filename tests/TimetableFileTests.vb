@@ -123,6 +123,19 @@ Public Class TimetableFileTests
     End Sub
 
     <Fact>
+    Public Sub CompactFileReadsBackTheSame()
+        FillTimetable()
+        SaveRawFahrplan2(folder & "\Save\fahrt2.fps")
+        StructureVars.FahrPlan = New StructureVars.FahrPlanDaten(16, 32) {}
+        StructureVars.ErstellterFahrplan = Nothing
+        LoadRawFahrplan2(folder & "\Save\fahrt2.fps")
+
+        AssertTimetableLoaded()
+        Assert.Equal("Wuppertal Vohwinkel - Gleis 2", StructureVars.FahrPlan(1, 1).FahrplanMain.EndPunkt)
+        Assert.Equal("Wuppertal Hbf - Gleis 1", StructureVars.FahrPlan(1, 1).FahrplanMain.StartPunkt)
+    End Sub
+
+    <Fact>
     Public Sub LoadTheLastTimetable()
         FillTimetable()
         SaveRawFahrplan(folder & "\Temp\lastfahrplan.fps")

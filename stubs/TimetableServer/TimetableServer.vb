@@ -96,12 +96,13 @@ Public Class StandInServer
                 If n = 0 Then Exit Do
                 got += n
             Loop
+            Dim form As String = Encoding.UTF8.GetString(body, 0, got)
             SyncLock m_Log
-                m_Log.WriteLine("CONNECT " & connectTarget & " | " & requestParts(0) & " " & requestPath & " | proxy credentials: " & credentials)
+                m_Log.WriteLine("CONNECT " & connectTarget & " | " & requestParts(0) & " " & requestPath & " | proxy credentials: " & credentials & " | " & form)
                 m_Log.Flush()
             End SyncLock
 
-            Dim page As String = Answer(requestPath, ParseForm(Encoding.UTF8.GetString(body, 0, got)))
+            Dim page As String = Answer(requestPath, ParseForm(form))
             Send(stream, "HTTP/1.0 200 OK" & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & vbCrLf & page)
             ' The program reads to the end of the stream: close the sending side, then take in what
             ' the client still sends, so that the close resets nothing.
