@@ -1,8 +1,6 @@
 Option Strict On
 
 Module StartUp
-    Private I As Integer
-
     Public Sub SetStartUp()
         'Set App Path
         ' CodeBase is a URI; its LocalPath is the plain file path on Windows and on Mono.

@@ -11,14 +11,12 @@ Module WebSiteLoadingFunctions
     ''' index is the leg, with index 0 holding the counts and overview.
     ''' </summary>
     Public Sub GetHTMLData()
-        Dim Pese As String = ""
         ' Index 1 marks the whole section, index 2 one journey group, and index 3 one field. Index
         ' 0 is never used.
         Dim Pos(3) As Integer, PosEnd(3) As Integer
-        Dim _start As Byte = 1, _end As Byte = 1
         ' The counters are Byte, so the journey and leg numbers go no higher than 255.
         Dim GruppeCount1 As Byte = 1, GruppeCount2 As Byte = 1
-        Dim Buffer As Integer, RawHTMLlocal As String
+        Dim RawHTMLlocal As String
 
         ' InStr positions are 1-based and InStr returns 0 when the text is not found. All the
         ' parsing below relies on that.
@@ -36,7 +34,6 @@ Module WebSiteLoadingFunctions
                 Pos(1) = InStr(RawHTMLlocal, StructureVars.Analysis.OriginalVRR.AnalyseHTML.AnalyseTripOverview.GesamtTrennung.Starter)
                 PosEnd(1) = InStr(Pos(1), RawHTMLlocal, StructureVars.Analysis.OriginalVRR.AnalyseHTML.AnalyseTripOverview.GesamtTrennung.Ender)
 
-                Buffer = Pos(1)
                 ' "|<->|" in a marker is replaced by the journey number. The loop runs while the
                 ' marker for the next number exists. Example: markers for 1, 2 and 3 are present,
                 ' so AnzahlFahrten ends at 3 and the loop stops when marker 4 is not found.
@@ -78,7 +75,6 @@ Module WebSiteLoadingFunctions
                 Pos(1) = InStr(RawHTMLlocal, StructureVars.Analysis.OriginalVRR.AnalyseHTML.AnalyseTrip.GesamtTrennung.Starter)
                 PosEnd(1) = InStr(Pos(1), RawHTMLlocal, StructureVars.Analysis.OriginalVRR.AnalyseHTML.AnalyseTrip.GesamtTrennung.Ender)
 
-                Buffer = Pos(1)
                 ' The second pass walks the detail sections for exactly the number of journeys
                 ' found in the overview. Detail numbering has to match overview numbering.
                 Do Until GruppeCount1 > StructureVars.FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten
@@ -149,7 +145,6 @@ Module WebSiteLoadingFunctions
                 Pos(2) = 1
                 PosEnd(2) = Len(StructureVars.RawHTML)
 
-                Buffer = Pos(2)
                 ' Overview groups on this page are not numbered. The loop moves Pos(2) past each
                 ' group starter to find the next one.
                 While InStr(Pos(2), RawHTMLlocal, StructureVars.Analysis.DeutscheBahn.AnalyseHTML.AnalyseTripOverview.GruppenTrennung.Starter) <> 0
@@ -185,7 +180,6 @@ Module WebSiteLoadingFunctions
                 Pos(1) = 1
                 PosEnd(1) = Len(StructureVars.RawHTML)
 
-                Buffer = Pos(1)
                 Dim TripPos(1) As Integer
                 While GruppeCount1 <= StructureVars.FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten
 
