@@ -97,19 +97,19 @@ Module StartUpFunctions
     End Sub
 
     Public Sub LoadQuickSelectData()
-        Dim ErrMsg(2) As String
+        Dim FileText(2) As String
 
-        ' ErrMsg(1) and ErrMsg(2) receive the file text returned by LoadFile, which is then split
-        ' into lines.
-        ErrMsg(1) = LoadFile(AppPath & "\Config\orte.txt")
+        ' FileText(1) and FileText(2) receive the file text returned by LoadFile, which is then
+        ' split into lines.
+        FileText(1) = LoadFile(AppPath & "\Config\orte.txt")
         ' Split stops after 20 pieces, so at most 20 towns are read. Anything after the 19th line
         ' break stays in the last piece, line breaks included. An empty file text yields one empty
         ' piece, which the loop below treats as the end of the list.
-        QuickList.Staedte = Split(ErrMsg(1), vbCrLf, 20)
+        QuickList.Staedte = Split(FileText(1), vbCrLf, 20)
         QuickList.StaedteAnzahl = QuickList.Staedte.Length
 
-        ErrMsg(2) = LoadFile(AppPath & "\Config\haltestellen.txt")
-        QuickList.HalteStellen = Split(ErrMsg(2), vbCrLf, 20)
+        FileText(2) = LoadFile(AppPath & "\Config\haltestellen.txt")
+        QuickList.HalteStellen = Split(FileText(2), vbCrLf, 20)
         QuickList.HalteStellenAnzahl = QuickList.HalteStellen.Length
 
         With frmFahrplan

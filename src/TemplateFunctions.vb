@@ -176,29 +176,29 @@ Module TemplateFunctions
         frmFahrplan.tvwFahrplanAnzeigen.Nodes.Clear()
 
         For x As Integer = 1 To FahrPlan(0, 0).FahrPlanOverView.AnzahlFahrten
-            Dim Start As Integer
-            Dim Start2 As Integer
+            Dim ConnectionIndex As Integer
+            Dim ChildIndex As Integer
 
             ' Connection 1 with duration 0:45 and changes 1 gets the label "Verbindung 1 -
             ' 0:45(1)".
-            Start = frmFahrplan.tvwFahrplanAnzeigen.Nodes.Add("Verbindung " & x & " - " & FixHTML(FahrPlan(x, 0).FahrPlanOverView.FahrtDauer) & "(" & FixHTML(FahrPlan(x, 0).FahrPlanOverView.Umstiege) & ")").Index
+            ConnectionIndex = frmFahrplan.tvwFahrplanAnzeigen.Nodes.Add("Verbindung " & x & " - " & FixHTML(FahrPlan(x, 0).FahrPlanOverView.FahrtDauer) & "(" & FixHTML(FahrPlan(x, 0).FahrPlanOverView.Umstiege) & ")").Index
 
             ' Writes the stripped duration to Temp\Debug0, Debug1 and so on, named after the root
             ' node's index.
-            SaveFile(AppPath & "\Temp\Debug" & Start, FixHTML(FahrPlan(x, 0).FahrPlanOverView.FahrtDauer))
-            Start2 = frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes.Add("Verbindungs Infos").Index
+            SaveFile(AppPath & "\Temp\Debug" & ConnectionIndex, FixHTML(FahrPlan(x, 0).FahrPlanOverView.FahrtDauer))
+            ChildIndex = frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes.Add("Verbindungs Infos").Index
 
-            frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes(Start2).Nodes.Add("Datum: " & FixHTML(FahrPlan(x, 0).FahrPlanOverView.Datum))
-            frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes(Start2).Nodes.Add("Uhrzeit: " & FixHTML(FahrPlan(x, 0).FahrPlanOverView.StartZeit) & "-" & FixHTML(FahrPlan(x, 0).FahrPlanOverView.EndZeit) & "(" & FixHTML(FahrPlan(x, 0).FahrPlanOverView.FahrtDauer) & ")")
+            frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes(ChildIndex).Nodes.Add("Datum: " & FixHTML(FahrPlan(x, 0).FahrPlanOverView.Datum))
+            frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes(ChildIndex).Nodes.Add("Uhrzeit: " & FixHTML(FahrPlan(x, 0).FahrPlanOverView.StartZeit) & "-" & FixHTML(FahrPlan(x, 0).FahrPlanOverView.EndZeit) & "(" & FixHTML(FahrPlan(x, 0).FahrPlanOverView.FahrtDauer) & ")")
 
             For y As Integer = 1 To FahrPlan(x, 0).FahrplanMain.AnzahlTrips
 
-                ' Start2 is reused here: it now points at this leg's node, not the info node.
-                Start2 = frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes.Add("Trip " & y).Index
+                ' ChildIndex is reused here: it now points at this leg's node, not the info node.
+                ChildIndex = frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes.Add("Trip " & y).Index
 
-                frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes(Start2).Nodes.Add("Fahrzeug: " & FixHTML(FahrPlan(x, y).FahrplanMain.FahrZeugTyp))
-                frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes(Start2).Nodes.Add("Einstieg: " & FixHTML(FahrPlan(x, y).FahrplanMain.StartZeit) & " " & FixHTML(FahrPlan(x, y).FahrplanMain.StartPunkt))
-                frmFahrplan.tvwFahrplanAnzeigen.Nodes(Start).Nodes(Start2).Nodes.Add("Ausstieg: " & FixHTML(FahrPlan(x, y).FahrplanMain.EndZeit) & " " & FixHTML(FahrPlan(x, y).FahrplanMain.EndPunkt))
+                frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes(ChildIndex).Nodes.Add("Fahrzeug: " & FixHTML(FahrPlan(x, y).FahrplanMain.FahrZeugTyp))
+                frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes(ChildIndex).Nodes.Add("Einstieg: " & FixHTML(FahrPlan(x, y).FahrplanMain.StartZeit) & " " & FixHTML(FahrPlan(x, y).FahrplanMain.StartPunkt))
+                frmFahrplan.tvwFahrplanAnzeigen.Nodes(ConnectionIndex).Nodes(ChildIndex).Nodes.Add("Ausstieg: " & FixHTML(FahrPlan(x, y).FahrplanMain.EndZeit) & " " & FixHTML(FahrPlan(x, y).FahrplanMain.EndPunkt))
 
             Next y
 

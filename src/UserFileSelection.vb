@@ -7,9 +7,9 @@ Module UserFileSelection
         On Error GoTo NoDir
         Dim objDir As New DirectoryInfo(DirsPath)
         Dim aryDirs() As DirectoryInfo = objDir.GetDirectories
-        Dim arySongs() As FileInfo = objDir.GetFiles(FileType)
+        Dim aryFiles() As FileInfo = objDir.GetFiles(FileType)
         Dim subDir As DirectoryInfo
-        Dim Song As FileInfo
+        Dim FoundFile As FileInfo
         With frmFahrplan
             .txtCurrentPath.Text = DirsPath
             .cmbFileType.Text = FileType
@@ -22,8 +22,8 @@ Module UserFileSelection
                 .lstFileList.Items.Add("[" & subDir.Name & "]")
             Next
             objDir.GetFiles(FileType)
-            For Each Song In arySongs
-                .lstFileList.Items.Add(Song.Name)
+            For Each FoundFile In aryFiles
+                .lstFileList.Items.Add(FoundFile.Name)
             Next
         End With
         Exit Sub
@@ -37,14 +37,14 @@ NoDir:
         Dim aryDirs() As DirectoryInfo = objDir.GetDirectories
         Dim index As Byte
 
-        Dim Customer As DirectoryInfo 'temp vars to hold the files found
-        Dim Order As FileInfo
+        Dim TemplateDir As DirectoryInfo 'temp vars to hold the files found
+        Dim TemplateFile As FileInfo
         ' Clears earlier names so that a shorter rescan leaves no old entries.
         Array.Clear(TemplateNames, 0, 255)
-        For Each Customer In aryDirs
-            For Each Order In Customer.GetFiles("template.htm")
+        For Each TemplateDir In aryDirs
+            For Each TemplateFile In TemplateDir.GetFiles("template.htm")
                 ' A subfolder counts as a template only if it holds template.htm.
-                TemplateNames(index) = Customer.Name
+                TemplateNames(index) = TemplateDir.Name
                 index = index + 1
             Next
         Next

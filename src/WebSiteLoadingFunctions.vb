@@ -305,12 +305,12 @@ Module WebSiteLoadingFunctions
     ''' </summary>
     Public Function UseSocket() As Boolean
         Dim HTMLPostData As String, HTMLSocketData As String
-        Dim Encoding() As Byte
+        Dim RequestBytes() As Byte
         Dim client As New TcpClient
         Dim Stream As NetworkStream
         Dim ServerAdress As String = ""
         Dim Port As String = ""
-        Dim Buffer As Boolean
+        Dim Success As Boolean
         Dim DepOrArr As Byte
         Dim PProxyClientFactory As Starksoft.Net.Proxy.PPC.ProxyClientFactory
         Dim PProxyClient As Starksoft.Net.Proxy.PPC.IProxyClient
@@ -321,7 +321,7 @@ Module WebSiteLoadingFunctions
             'OriginalVRR (885)
             HTMLSocketData = "POST " + StructureVars.Analysis.OriginalVRR.ServerConfig.WebSite + " HTTP/1.0" + vbNewLine + "Content-Type: application/x-www-form-urlencoded;charset=utf-8" + vbNewLine + "Content-Length: " + CStr(System.Text.Encoding.UTF8.GetByteCount(HTMLPostData)) + vbNewLine + vbNewLine + HTMLPostData
             'OriginalVRR (885)
-            Encoding = System.Text.Encoding.UTF8.GetBytes(HTMLSocketData)
+            RequestBytes = System.Text.Encoding.UTF8.GetBytes(HTMLSocketData)
             'OriginalVRR (885)
             ServerAdress = StructureVars.Analysis.OriginalVRR.ServerConfig.ServerAdress
             Port = StructureVars.Analysis.OriginalVRR.ServerConfig.Port
@@ -340,7 +340,7 @@ Module WebSiteLoadingFunctions
             'Deutsche Bahn AG (5921)
             HTMLSocketData = "POST " + StructureVars.Analysis.DeutscheBahn.ServerConfig.WebSite + " HTTP/1.0" + vbNewLine + "Content-Type: application/x-www-form-urlencoded;charset=utf-8" + vbNewLine + "Content-Length: " + CStr(System.Text.Encoding.UTF8.GetByteCount(HTMLPostData)) + vbNewLine + vbNewLine + HTMLPostData
             'Deutsche Bahn AG (5921)
-            Encoding = System.Text.Encoding.UTF8.GetBytes(HTMLSocketData)
+            RequestBytes = System.Text.Encoding.UTF8.GetBytes(HTMLSocketData)
             'Deutsche Bahn AG (5921)
             ServerAdress = StructureVars.Analysis.DeutscheBahn.ServerConfig.ServerAdress
             Port = StructureVars.Analysis.DeutscheBahn.ServerConfig.Port
@@ -370,7 +370,7 @@ Module WebSiteLoadingFunctions
 
             If Stream.CanWrite And Stream.CanRead Then
                 'senden des HTML Codes
-                Stream.Write(Encoding, 0, Encoding.Length)
+                Stream.Write(RequestBytes, 0, RequestBytes.Length)
                 ' The whole response, headers included, is read as UTF-8 into RawHTML.
                 Dim sr As New IO.StreamReader(Stream, System.Text.Encoding.UTF8)
                 StructureVars.RawHTML = sr.ReadToEnd
@@ -381,18 +381,18 @@ Module WebSiteLoadingFunctions
             End If
 
             client.Close()
-            Buffer = True
+            Success = True
 
         Catch
 
             ' Any failure in the block, whether proxy setup, port conversion, connecting or
             ' reading, ends here. The caller then gets False and the debug view.
-            Buffer = False
+            Success = False
             frmFahrplan.txtDebug.Text = "No Internet Connection! (Socket Error)"
             ChangeMenu(StructureVars.MenuTree.Debug)
         End Try
 
-        Return Buffer
+        Return Success
 
     End Function
 
