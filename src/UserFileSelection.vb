@@ -21,7 +21,6 @@ Module UserFileSelection
                 ' Only the folder's own name, e.g. "\Storage\Timetables" gives "Timetables".
                 .lstFileList.Items.Add("[" & subDir.Name & "]")
             Next
-            objDir.GetFiles(FileType)
             For Each FoundFile In aryFiles
                 .lstFileList.Items.Add(FoundFile.Name)
             Next

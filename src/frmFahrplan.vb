@@ -335,7 +335,7 @@ Public Class frmFahrplan
                 ' Only paths longer than two characters go up a level. For example, "\Save\" loses
                 ' its trailing "\" to give "\Save", InStrRev finds "\" at 1, and the result is
                 ' "\". The root "\" itself is left as it is. A "/" from a Mono path counts as "\" too.
-                If Len(txtCurrentPath.Text) > 1 And Len(txtCurrentPath.Text) > 2 Then
+                If Len(txtCurrentPath.Text) > 2 Then
                     tmpSelectedPath = Mid$(txtCurrentPath.Text, 1, Len(txtCurrentPath.Text) - 1)
                     txtCurrentPath.Text = Mid$(tmpSelectedPath, 1, InStrRev(tmpSelectedPath.Replace("/", "\"), "\"))
                     SetUpDirList(txtCurrentPath.Text, cmbFileType.Text)
