@@ -4,13 +4,13 @@ Module MenuFunction
     ''' <summary>
     ''' Sets CurrentMenu and shows the matching panel. Back works out the parent from the numeric
     ''' menu code: codes not divisible by 10 step back by 1. Codes divisible by 10 step back by 10,
-    ''' and those at or below 50 return to the main menu. Back on the main menu changes nothing.
+    ''' and those up to Hilfe (50) return to the main menu. Back on the main menu changes nothing.
     ''' </summary>
     Public Sub ChangeMenu(ByVal ChoosenMenu As StructureVars.MenuTree)
         If ChoosenMenu = StructureVars.MenuTree.Back Then
             If StructureVars.CurrentMenu <> StructureVars.MenuTree.MainMenu Then
                 If (StructureVars.CurrentMenu Mod 10) = 0 Then
-                    If StructureVars.CurrentMenu <= 50 Then
+                    If StructureVars.CurrentMenu <= StructureVars.MenuTree.Hilfe Then
                         StructureVars.CurrentMenu = StructureVars.MenuTree.MainMenu
                     ElseIf StructureVars.CurrentMenu = StructureVars.MenuTree.SelectFile And StructureVars.FavoriteFilePath.Which = "Load" Then
                         StructureVars.CurrentMenu = StructureVars.MenuTree.Favoriten
